@@ -50,10 +50,12 @@ Public Class Form1
             testTextBox(i).Font = New Font("Arial", 8)
             testTextBox(i).Size = New System.Drawing.Size(70, 12)
             ' Example: box 7 lands at x=75, y=92, the month cell of row 3.
-            testTextBox(i).Location = New Point(i Mod 3 * 70 + 5, i \ 3 * 12 + 68)
+            testTextBox(i).Location = New Point((i Mod 3) * 70 + 5, (i \ 3) * 12 + 68)
             testTextBox(i).BackColor = Color.White
             testTextBox(i).BorderStyle = BorderStyle.FixedSingle
             AddHandler testTextBox(i).Click, AddressOf testTextBox_Click
+            AddHandler testTextBox(i).TextChanged, AddressOf TextBox1_TextChanged
+            AddHandler testTextBox(i).KeyDown, AddressOf testTextBox_KeyDown
         Next i
         Me.Controls.AddRange(testTextBox)       'ここでまとめて追加
         Button3.Enabled = False
@@ -558,7 +560,7 @@ Public Class Form1
     End Sub
 
     Private Sub testTextBox_Click(sender As Object, e As EventArgs)
-        If beforeindex < 50 Then
+        If beforeindex < testTextBox.Length Then
             testTextBox(beforeindex).BorderStyle = BorderStyle.FixedSingle  'クリックしたコントロール以外は通常の線でループ描画
         End If
 
@@ -567,13 +569,14 @@ Public Class Form1
         testTextBox(i).BorderStyle = BorderStyle.Fixed3D    'クリックしたコントロールのみ3Dにする
         beforeindex = i
         iro0 = i
+        testTextBox(i).Focus()
     End Sub
 
     Private Sub testTextBox_KeyDown(sender As Object, e As KeyEventArgs)
         If e.KeyCode = Keys.Enter Then
             Dim iv As Integer = Array.IndexOf(testTextBox, sender)
-            Dim NN As Integer = (sender + 3) \ 3
-            Dim kk As Integer = sender Mod 3 + 1
+            Dim NN As Integer = (iv + 3) \ 3
+            Dim kk As Integer = iv Mod 3 + 1
         End If
     End Sub
 
