@@ -181,26 +181,27 @@ Public Class Form1
             Exit Sub
         End If
 
-        Dim sw As New StreamWriter(OFN2, False, System.Text.Encoding.GetEncoding("UTF-8"))
+        Using sw As New StreamWriter(OFN2, False, System.Text.Encoding.GetEncoding("UTF-8"))
 
-        Dim dd As String = ""
-        Dim NN As Integer
-        Dim kk As Integer
-        ' n walks the cells in box order. Every third cell (kk = 3) completes one row and writes
-        ' it as a line.
-        For n As Object = 0 To DMax * 3
-            NN = (n + 3) \ 3
-            kk = n Mod 3 + 1
-            If kk <> 3 Then
-                dd = dd & Dat(NN, kk).ToString & ","
-            ElseIf kk = 3 Then
-                dd &= Dat(NN, kk).ToString
-                sw.WriteLine(dd)
-                dd = ""
-            End If
-        Next n
+            Dim dd As String = ""
+            Dim NN As Integer
+            Dim kk As Integer
+            ' n walks the cells in box order. Every third cell (kk = 3) completes one row and writes
+            ' it as a line.
+            For n As Object = 0 To DMax * 3 - 1
+                NN = (n + 3) \ 3
+                kk = n Mod 3 + 1
+                If kk <> 3 Then
+                    dd = dd & Dat(NN, kk).ToString & ","
+                ElseIf kk = 3 Then
+                    dd &= Dat(NN, kk).ToString
+                    sw.WriteLine(dd)
+                    dd = ""
+                End If
+            Next n
 
-        sw.Close()
+            sw.Close()
+        End Using
 
         Button1.Enabled = True
         Button1.BackColor = Color.FromArgb(255, 255, 128)
@@ -322,8 +323,8 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Copies the boxes into Dat in box order and stops at the first empty box. A blank cell
-    ''' therefore ends the data, even with filled boxes after it.
+    ''' Copies the boxes into Dat in box order and stops at the first empty box or after the last
+    ''' box. A blank cell therefore ends the data, even with filled boxes after it.
     ''' </summary>
     Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Click
         Dim dd As Double
@@ -332,7 +333,7 @@ Public Class Form1
         Dim ii As Integer = 0
         NN = 0
         kk = 0
-        Do While (testTextBox(ii).Text) <> ""
+        Do While ii < testTextBox.Length AndAlso (testTextBox(ii).Text) <> ""
             NN = (ii + 3) \ 3
             kk = ii Mod 3 + 1
             dd = Val(testTextBox(ii).Text)
@@ -366,7 +367,9 @@ Public Class Form1
     ''' ii=1. Because grpdisp plots log10(psa*100), grid value ii stands for PSA ii/100.
     ''' </summary>
     Private Sub grpaper()
+        Dim oldImage As Image = PictureBox1.Image
         PictureBox1.Image = New Bitmap(PictureBox1.Size.Width, PictureBox1.Size.Height)
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
         '参照先を生成
         Dim g1 As Graphics = Graphics.FromImage(PictureBox1.Image)
@@ -489,6 +492,12 @@ Public Class Form1
                 g1.DrawLine(pen1, dx + 50, 150, dx + 50, 550)
             End If
         Next
+        g1.Dispose()
+        g2.Dispose()
+        pen1.Dispose()
+        pen2.Dispose()
+        pen3.Dispose()
+        strFont.Dispose()
     End Sub
 
     ''' <summary>
@@ -556,6 +565,12 @@ Public Class Form1
             ix0 = ix1
             iy0 = iy1
         Next
+        g1.Dispose()
+        g2.Dispose()
+        pen1.Dispose()
+        pen2.Dispose()
+        pen3.Dispose()
+        strFont.Dispose()
 
     End Sub
 
@@ -588,41 +603,44 @@ Public Class Form1
         If path = "" Then Exit Sub
 
         ' 指定したパスのCSVを開く
-        Dim reader As New StreamReader(path)
+        Using reader As New StreamReader(path)
 
-        ' CSVの中身を格納する部品
-        Dim line As String
-        Dim values() As String
+            ' CSVの中身を格納する部品
+            Dim line As String
+            Dim values() As String
 
-        ' StreamReaderは左端から順番に読み込む（左＞右＞左＞右...）
-        '１行目から末尾（空）までくり返し行います
-        line = reader.ReadLine()
-        Dim ii As Integer = 1
-        Do While Not IsNothing(line)
-
-            ' 読み込み結果を上記部品に記録
-            values = line.Split(",")
-
-
-            ' Each line needs at least three comma fields. Line ii fills row ii and boxes ii*3-3
-            ' .. ii*3-1.
-            Dat(ii, 1) = values(0)
-            testTextBox(ii * 3 - 3).Text = values(0)
-            Dat(ii, 2) = values(1)
-            testTextBox(ii * 3 - 2).Text = values(1)
-            Dat(ii, 3) = values(2)
-            testTextBox(ii * 3 - 1).Text = values(2)
-
-            ii = ii + 1
-
-            ' 改行文字を読み飛ばし、次の行へ
+            ' StreamReaderは左端から順番に読み込む（左＞右＞左＞右...）
+            '１行目から末尾（空）までくり返し行います
             line = reader.ReadLine()
-        Loop
-        ' Equals the number of lines read, or 0 for an empty file.
-        DMax = ii - 1
-        Debug.WriteLine(DMax)
-        ' 最後に片付け
-        reader.Close()
+            Dim ii As Integer = 1
+            Do While Not IsNothing(line) AndAlso ii <= 50
+
+                ' 読み込み結果を上記部品に記録
+                values = line.Split(",")
+
+
+                ' A line with fewer than three comma fields, a blank one too, is skipped. Row ii fills
+                ' boxes ii*3-3 .. ii*3-1; reading stops after row 50, the last box row.
+                If values.Length >= 3 Then
+                    Dat(ii, 1) = values(0)
+                    testTextBox(ii * 3 - 3).Text = values(0)
+                    Dat(ii, 2) = values(1)
+                    testTextBox(ii * 3 - 2).Text = values(1)
+                    Dat(ii, 3) = values(2)
+                    testTextBox(ii * 3 - 1).Text = values(2)
+
+                    ii = ii + 1
+                End If
+
+                ' 改行文字を読み飛ばし、次の行へ
+                line = reader.ReadLine()
+            Loop
+            ' Equals the number of rows read, or 0 for an empty file.
+            DMax = ii - 1
+            Debug.WriteLine(DMax)
+            ' 最後に片付け
+            reader.Close()
+        End Using
     End Sub
 
     Private Sub TextBox1_TextChanged(sender As Object, e As EventArgs)
@@ -639,12 +657,12 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Clears rows 0..35 only, matching the 105 boxes that TxtCls empties.
+    ''' Clears rows 0..50, matching the 150 boxes that TxtCls empties.
     ''' </summary>
     Private Sub DataCls()
         Dim ix, iy As Integer
 
-        For iy = 0 To 35
+        For iy = 0 To 50
             For ix = 0 To 4
                 Dat(iy, ix) = 0
             Next ix
@@ -653,7 +671,7 @@ Public Class Form1
 
     Private Sub TxtCls()
         Dim iz As Integer
-        For iz = 0 To 104
+        For iz = 0 To 149
             testTextBox(iz).Text = ""
         Next iz
     End Sub

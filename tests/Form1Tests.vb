@@ -127,8 +127,10 @@ Public Class Form1Tests
     Public Sub EntryClearsThenFinishTakesRowsIn()
         WithForm(Sub(f)
                      Box(f, 3).Text = "old"
+                     Box(f, 120).Text = "2019"
                      Btn(f, 1).PerformClick()
                      Assert.Equal("", Box(f, 3).Text)
+                     Assert.Equal("", Box(f, 120).Text)
                      Assert.Same(Box(f, 0), f.ActiveControl)
                      AssertEnabled(f, 1, 8, 9)
                      Fill(f, "2020", "11", "12.5", "2021", "2", "0.5")
@@ -160,7 +162,7 @@ Public Class Form1Tests
     <Fact>
     Public Sub LoadFillsTableAndBoxesAndCancelLoadsNothing()
         WithForm(Sub(f)
-                     Load(f, "2020,11,12.5", "2021,2,0.5", "2021,8,3")
+                     Load(f, "2020,11,12.5", "", "2021,2,0.5", "2021,5", "2021,8,3")
                      Assert.Equal(3, DMax(f))
                      Assert.Equal("0.5", Box(f, 5).Text)
                      Assert.Equal(8.0, Dat(f, 3, 2))
@@ -202,6 +204,13 @@ Public Class Form1Tests
                      ClickAnswering(f, 2, saved)
                      Assert.Equal(2, DMax(f))
                      Assert.Equal({"2020", "11", "12.5", "2021", "2", "0.5", ""}, Enumerable.Range(0, 7).Select(Function(i) Box(f, i).Text))
+                     ' All 150 boxes full: finish stops at the last box and save writes all 50 rows.
+                     Dim full As String() = Enumerable.Range(1, 50).Select(Function(i) "2020," & i & ",1.5").ToArray()
+                     Load(f, full)
+                     Btn(f, 9).PerformClick()
+                     Assert.Equal(50, DMax(f))
+                     ClickAnswering(f, 4, Path.Combine(dir, "full.csv"))
+                     Assert.Equal(full, File.ReadAllLines(Path.Combine(dir, "full.csv")))
                  End Sub)
     End Sub
 
