@@ -54,7 +54,7 @@ Public Class Form1
             testTextBox(i).BackColor = Color.White
             testTextBox(i).BorderStyle = BorderStyle.FixedSingle
             AddHandler testTextBox(i).Click, AddressOf testTextBox_Click
-            AddHandler testTextBox(i).TextChanged, AddressOf TextBox1_TextChanged
+            AddHandler testTextBox(i).TextChanged, AddressOf testTextBox_TextChanged
             AddHandler testTextBox(i).KeyDown, AddressOf testTextBox_KeyDown
         Next i
         Me.Controls.AddRange(testTextBox)       'ここでまとめて追加
@@ -643,7 +643,7 @@ Public Class Form1
         End Using
     End Sub
 
-    Private Sub TextBox1_TextChanged(sender As Object, e As EventArgs)
+    Private Sub testTextBox_TextChanged(sender As Object, e As EventArgs)
         Dim NN As Integer
         Dim dd As Double
         Dim kk As Integer
