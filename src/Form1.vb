@@ -188,7 +188,7 @@ Public Class Form1
             Dim kk As Integer
             ' n walks the cells in box order. Every third cell (kk = 3) completes one row and writes
             ' it as a line.
-            For n As Object = 0 To DMax * 3 - 1
+            For n As Integer = 0 To DMax * 3 - 1
                 NN = (n + 3) \ 3
                 kk = n Mod 3 + 1
                 If kk <> 3 Then
