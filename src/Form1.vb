@@ -387,7 +387,7 @@ Public Class Form1
 
         g1.Clear(Color.White)
         Y0 = 550
-        Dim width As Double
+        Dim labelValue As Double
         Dim s1 As String
         Dim strFont As System.Drawing.Font
 
@@ -443,8 +443,8 @@ Public Class Form1
         For i2 As Integer = 1 To 6
             ' Labels run 0.01 to 1000. Each one is drawn 10px above its decade line at
             ' 550-80*(i2-1).
-            width = 10 ^ (i2) / 1000
-            s1 = width.ToString
+            labelValue = 10 ^ (i2) / 1000
+            s1 = labelValue.ToString
             g1.DrawString(
              s1,
              strFont,
