@@ -456,7 +456,6 @@ Public Class Form1
         Dim YY02 As Integer
         Dim dx As Integer
         Dim kx As Double
-        Dim s2 As String
 
         YY01 = Dat(1, 1)
         YY02 = Dat(DMax, 1)
@@ -519,9 +518,7 @@ Public Class Form1
         Dim kx As Double
         Dim s1 As String
         Dim strFont As System.Drawing.Font
-        Dim dx As Double
         Dim dy As Double
-        Dim dy0 As Double
         Dim ix1 As Integer
         Dim iy1 As Integer
         Dim ix0 As Integer
