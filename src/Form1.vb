@@ -668,7 +668,7 @@ Public Class Form1
 
     Private Sub TxtCls()
         Dim iz As Integer
-        For iz = 0 To 149
+        For iz = 0 To testTextBox.Length - 1
             testTextBox(iz).Text = ""
         Next iz
     End Sub
